@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="CSSDprocessStart.aspx.vb" Inherits="CSSD_CSSDprocessStart" EnableEventValidation="true" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="CSSDprocessStart.aspx.vb" Inherits="CSSD_CSSDprocessStart" EnableEventValidation="true" %>
 
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
@@ -251,22 +251,22 @@
                                                 <tr >
                                                     <td  style="text-align:left;">
                                                         <%#Container.DataItem("SLno")%>
-                                                        <input type="hidden" id="hidSLno" runat="server" value="<%#Container.DataItem("SLno")%>" />
+                                                        <input type="hidden" id="hidSLno" runat="server" value='<%#Container.DataItem("SLno")%>' />
                                                     </td>
                                                     <td style="text-align:left;">
                                                         <%#Container.DataItem("ItemName")%>
-                                                        <input type="hidden" id="hidItemName" runat="server" value="<%#Container.DataItem("ItemName")%>" />
-                                                        <input type="hidden" id="hidItemCode" runat="server" value="<%#Container.DataItem("ItemCode")%>" />
+                                                        <input type="hidden" id="hidItemName" runat="server" value='<%#Container.DataItem("ItemName")%>' />
+                                                        <input type="hidden" id="hidItemCode" runat="server" value='<%#Container.DataItem("ItemCode")%>' />
                                                     </td>
                                                     <td style="text-align:left;">
                                                         <%#Container.DataItem("Batch")%>
-                                                        <input type="hidden" id="hidBatchCode" runat="server" value="<%#Container.DataItem("Batch")%>" />
-                                                        <input type="hidden" id="hidExpDate" runat="server" value="<%#Container.DataItem("ExpDate")%>" />
-                                                        <input type="hidden" id="hidBQty" runat="server" value="<%#Container.DataItem("BQty")%>" />
+                                                        <input type="hidden" id="hidBatchCode" runat="server" value='<%#Container.DataItem("Batch")%>' />
+                                                        <input type="hidden" id="hidExpDate" runat="server" value='<%#Container.DataItem("ExpDate")%>' />
+                                                        <input type="hidden" id="hidBQty" runat="server" value='<%#Container.DataItem("BQty")%>' />
                                                     </td>
                                                     <td  style="text-align:right;">
                                                         <%#Container.DataItem("Qty")%>
-                                                        <input type="hidden" id="hidQty" runat="server" value="<%#Container.DataItem("Qty")%>" />
+                                                        <input type="hidden" id="hidQty" runat="server" value='<%#Container.DataItem("Qty")%>' />
                                                     </td>
                                                     <td width="10px" style="text-align:right;">
                                                         <asp:ImageButton CssClass="NewButton" ID="imgEdit" runat="server"
@@ -278,7 +278,7 @@
                                                             ImageUrl="../Img/boxclose.png" ToolTip="Delete Row" Style="padding: 0px" CommandName="DeleteRow"
                                                             data-itcode='<%#Container.DataItem("ItemCode")%>' data-batch='<%#Container.DataItem("Batch")%>'
                                                             CommandArgument='<%#Container.DataItem("SLno")%>' />
-                                                                 <input type="hidden" id="hidSaved" runat="server" value="<%#Container.DataItem("SAVED")%>" />
+                                                                 <input type="hidden" id="hidSaved" runat="server" value='<%#Container.DataItem("SAVED")%>' />
                                                     </td>
                                                 </tr>
                                             </ItemTemplate>

@@ -376,7 +376,7 @@ Partial Class CSSD_CSSDprocessStart
                                     CType(ctr.FindControl("hidBQty"), HtmlInputHidden).Value = CType(rptItemSelection.Items(i).FindControl("hidBQty"), HtmlInputHidden).Value
                                     CType(ctr.FindControl("hidExpDate"), HtmlInputHidden).Value = CType(rptItemSelection.Items(i).FindControl("hidExpDate"), HtmlInputHidden).Value
                                     CType(ctr.FindControl("hidBQty"), HtmlInputHidden).Value = CType(rptItemSelection.Items(i).FindControl("hidBQty"), HtmlInputHidden).Value
-                                    CType(ctr.FindControl("txtQTY"), TextBox).Text = CType(rptItemSelection.Items(i).FindControl("hidBQty"), HtmlInputHidden).Value
+                                    CType(ctr.FindControl("txtQTY"), TextBox).Text = CType(rptItemSelection.Items(i).FindControl("hidQty"), HtmlInputHidden).Value
                                     CType(ctr.FindControl("hidFootItemSlno"), HtmlInputHidden).Value = CType(rptItemSelection.Items(i).FindControl("hidSLno"), HtmlInputHidden).Value
                                     gn.RunScript(Me, "$('#rptItemSelection_txtQTY').attr('readonly','true');", True)
 
