@@ -29,7 +29,7 @@ case "$1" in
 esac
 stop
 
-packages="mono-devel mono-fastcgi-server4 nginx-light postgresql"
+packages="mono-devel mono-fastcgi-server4 nginx-light postgresql curl"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     $sudo apt-get update

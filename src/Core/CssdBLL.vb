@@ -55,7 +55,7 @@ Namespace Cylaza.Sysatro.CAS.Core
                         "WHERE (@p0 = 0 OR h.serial = @p0) AND (@p1 = '' OR m.mname ILIKE '%' || @p1 || '%') " &
                         "AND (@p2::date IS NULL OR h.start_time::date = @p2::date) AND (@p3 = '' OR " & TimeSlotSql & " = @p3) " &
                         "AND (@p4 = 0 OR " & DurationSql & " = @p4) AND (@p5 = '' OR o.oname ILIKE '%' || @p5 || '%') " &
-                        "ORDER BY h.serial",
+                        "ORDER BY h.serial DESC",
                         docNo, machine, If(scheduledDate = Date.MinValue, Nothing, CObj(scheduledDate)), timeSlot, duration, processedBy)
         End Function
 
