@@ -29,7 +29,8 @@ case "$1" in
 esac
 stop
 
-packages="mono-devel mono-fastcgi-server4 nginx-light postgresql curl"
+packages="mono-devel mono-fastcgi-server4 nginx-light postgresql curl libjs-jquery libjs-jquery-ui
+    libjs-jquery-ui-theme-cupertino libjs-jquery-timepicker"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     $sudo apt-get update
@@ -37,6 +38,17 @@ if [ -n "$missing" ]; then
 fi
 
 dotnet build "$root/src/App.vbproj" -nologo -v quiet
+# The browser libraries, from Debian's packages, where the page links them.
+js=/usr/share/javascript
+site=$root/src
+mkdir -p "$site/jqueryui/css/cupertino" "$site/CSS"
+cp -L $js/jquery/jquery.min.js "$site/jqueryui/js/jquery.js"
+cp -L $js/jquery-ui/jquery-ui.min.js "$site/jqueryui/js/jquery-ui.js"
+cp -L $js/jquery-timepicker/jquery-ui-timepicker-addon.min.js "$site/jqueryui/js/jquery.datetimepicker.js"
+cp -L $js/jquery-ui-themes/cupertino/jquery-ui.min.css "$site/jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css"
+cp -rL $js/jquery-ui-themes/cupertino/images "$site/jqueryui/css/cupertino/"
+cp -L $js/jquery-timepicker/jquery-ui-timepicker-addon.min.css "$site/CSS/jquery.timepicker.css"
+cp -L $js/jquery-timepicker/jquery-ui-timepicker-addon.min.css "$site/CSS/jquery.datetimepicker.css"
 
 if [ ! -f "$pgdata/PG_VERSION" ]; then
     mkdir -p "$pgdata"

@@ -9,6 +9,8 @@
     <link href="../css/EMRStyle.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" />
     <link href="../CSS/jquery.timepicker.css" rel="stylesheet" type="text/css" />
+    <script src="../jqueryui/js/jquery.js" type="text/javascript"></script>
+    <script src="../jqueryui/js/jquery-ui.js" type="text/javascript"></script>
     <script src="../jqueryui/js/JScript.TimePicker.js" type="text/javascript"></script>
      <script type="text/javascript" src="../jqueryui/js/jquery.datetimepicker.js" charset="utf-8"></script>
     <link href="../CSS/jquery.datetimepicker.css" rel="stylesheet" type="text/css" />

@@ -78,6 +78,22 @@ Namespace Cylaza.Sysatro.CAS.Core
         End Function
 
         ''' <summary>
+        ''' The operators ("operator"), items ("item") or batches of itemCode ("batch") whose name contains
+        ''' the text: code and name, for batches also expiry (dd/MM/yyyy) and stock.
+        ''' </summary>
+        Public Function GetLookup(ByVal kind As String, ByVal text As String, ByVal itemCode As String) As DataTable
+            Select Case kind
+                Case "operator"
+                    Return Fill("SELECT ocode AS code, oname AS name FROM operator WHERE oname ILIKE '%' || @p0 || '%' ORDER BY oname", text)
+                Case "item"
+                    Return Fill("SELECT icode AS code, iname AS name FROM item WHERE iname ILIKE '%' || @p0 || '%' ORDER BY iname", text)
+                Case Else
+                    Return Fill("SELECT batch AS code, batch AS name, to_char(expdate, 'DD/MM/YYYY') AS expiry, stock FROM item_batch " &
+                                "WHERE icode = @p1 AND batch ILIKE '%' || @p0 || '%' ORDER BY expdate", text, itemCode)
+            End Select
+        End Function
+
+        ''' <summary>
         ''' How many stored documents carry this sterilization batch.
         ''' </summary>
         Public Function ConfirmSterilizeBatchDuplication(ByVal batch As String) As Integer
