@@ -173,7 +173,7 @@ Public Class ProcessStartTests
     End Sub
 
     <Fact>
-    Public Sub Save_RefusesMissingOperatorBatchDuplicateOldExpiryAndNoItems()
+    Public Sub Save_RefusesMissingOperatorBatchDuplicateOldExpiryNoItemsAndFailedStore()
         Dim batch As String = NewBatch()
         SaveNew(batch)
         Dim p As PageSession = New PageSession().OpenSlot()
@@ -186,6 +186,9 @@ Public Class ProcessStartTests
         Assert.True(p.Click("cmdSave").Shows("Invalid expiry date"))
         p.SetField("txtExpiryDate", Today.ToString("dd/MM/yyyy")).ClickImage("ctl01$imgDelete")
         Assert.True(p.Click("cmdSave").Shows("Atleast one item required to save"))
+        ' A line the database refuses (batch longer than its column) rolls the header back too.
+        p.AddItem("IT001", "Artery Forceps", New String("X"c, 40), 40, "5")
+        Assert.True(p.Click("cmdSave").Shows("Sorry, Unable to save...Something went wrong "))
         Assert.Equal(docNo, New PageSession().OpenSlot().Value("txtDocNo"))
     End Sub
 
