@@ -52,7 +52,7 @@ cp -L $js/jquery-timepicker/jquery-ui-timepicker-addon.min.css "$site/CSS/jquery
 
 if [ ! -f "$pgdata/PG_VERSION" ]; then
     mkdir -p "$pgdata"
-    [ "$(id -u)" = 0 ] && chown postgres "$pgroot" "$pgdata"
+    [ "$(id -u)" = 0 ] && chown postgres "$pgdata"
     as_postgres "$pgbin/initdb" -D "$pgdata" -U postgres --auth=trust >/dev/null
     fresh=1
 fi
