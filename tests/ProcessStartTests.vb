@@ -25,6 +25,11 @@ Public Class ProcessStartTests
         Return Regex.Matches(p.Html, "imgEdit_\d+""[^>]*/>\s*</td><td align=""left"">(\d+)</td>").Cast(Of Match)().Select(Function(m) CInt(m.Groups(1).Value)).ToList()
     End Function
 
+    ' Opens data entry for a slot with two item lines added on the page.
+    Private Shared Function OpenWithTwoLines() As PageSession
+        Return New PageSession().OpenSlot().AddItem("IT001", "Artery Forceps", "AF-2026-01", 40, "5").AddItem("IT002", "Mayo Scissors", "MS-2026-01", 30, "3")
+    End Function
+
     ' Opens a stored document from the search list, as the grid's Edit button does.
     Private Shared Function OpenStored(ByVal docNo As String) As PageSession
         Dim p As PageSession = New PageSession().Open()
@@ -131,8 +136,7 @@ Public Class ProcessStartTests
 
     <Fact>
     Public Sub Job8_EditedLineGoesBackInPlace()
-        Dim p As PageSession = New PageSession().OpenSlot()
-        p.AddItem("IT001", "Artery Forceps", "AF-2026-01", 40, "5").AddItem("IT002", "Mayo Scissors", "MS-2026-01", 30, "3")
+        Dim p As PageSession = OpenWithTwoLines()
         p.ClickImage("ctl01$imgEdit")
         Assert.Equal("Artery Forceps", p.Value("txtITEMS"))
         Assert.Equal("5", p.Value("txtQTY"))
@@ -144,8 +148,7 @@ Public Class ProcessStartTests
 
     <Fact>
     Public Sub Job9_DeleteDropsAddedLineAndDeletesStoredLineAfterConfirmation()
-        Dim p As PageSession = New PageSession().OpenSlot()
-        p.AddItem("IT001", "Artery Forceps", "AF-2026-01", 40, "5").AddItem("IT002", "Mayo Scissors", "MS-2026-01", 30, "3")
+        Dim p As PageSession = OpenWithTwoLines()
         p.ClickImage("ctl01$imgDelete")
         Assert.Equal({"1"}, p.Values("hidSLno"))
         Assert.Equal({"IT002"}, p.Values("hidItemCode"))
