@@ -24,10 +24,11 @@ stop() {
 }
 case "$1" in
     stop) stop; exit 0 ;;
-    test) pgdata=$pgroot/pgtest; rm -rf "$pgdata" ;;
+    test) pgdata=$pgroot/pgtest ;;
     *) pgdata=$pgroot/pg ;;
 esac
 stop
+[ "$1" = test ] && rm -rf "$pgdata"
 
 packages="mono-devel mono-fastcgi-server4 nginx-light postgresql curl libjs-jquery libjs-jquery-ui
     libjs-jquery-ui-theme-cupertino libjs-jquery-timepicker"
@@ -66,7 +67,8 @@ fi
 PATH=$root/host:$PATH nohup fastcgi-mono-server4 /applications=/:"$root/src" /socket=tcp:127.0.0.1:9081 \
     >"$run/fastcgi.log" 2>&1 &
 echo $! >"$run/fastcgi.pid"
-nginx -p "$root/" -e .run/nginx-error.log -c host/nginx.conf
+# Workers run as the starting user, so they can write their temp files in .run/ even when others cannot.
+nginx -p "$root/" -e .run/nginx-error.log -c host/nginx.conf -g "user $(id -un);"
 
 # The first request compiles the page; wait for it.
 for i in $(seq 120); do
