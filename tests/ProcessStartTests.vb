@@ -156,6 +156,8 @@ Public Class ProcessStartTests
 
         Dim docNo As String = SaveNew(NewBatch(), twoLines:=True)
         p = OpenStored(docNo).ClickImage("ctl01$imgDelete")
+        Assert.Equal({"IT001", "IT002"}, p.SetField("hdncancel", "N").Click("btndelete").Values("hidItemCode"))
+        p = p.ClickImage("ctl01$imgDelete")
         Assert.Contains("confirmdelete()", p.Html)
         Assert.Equal("IT001", p.Value("hdnitcode"))
         Assert.True(p.SetField("hdncancel", "Y").Click("btndelete").Shows("Deleted Successfully "))

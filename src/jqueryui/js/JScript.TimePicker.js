@@ -39,7 +39,7 @@ function confirmdelete() {
         title: 'Delete', modal: true,
         buttons: {
             Yes: function () { $(this).dialog('close'); $('#hdncancel').val('Y'); $('#btndelete').click(); },
-            No: function () { $(this).dialog('close'); }
+            No: function () { $(this).dialog('close'); $('#hdncancel').val('N'); $('#btndelete').click(); }
         },
         close: function () { $(this).dialog('destroy'); }
     });
