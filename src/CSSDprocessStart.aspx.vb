@@ -486,6 +486,7 @@ Partial Class CSSD_CSSDprocessStart
                 ' recreates Items.
                 Dim cmd As New RepeaterCommandEventArgs(rptItemSelection.Controls(rptItemSelection.Controls.Count - 1), btnsave, arg)
                 rptItemSelection_ItemCommand(btnsave, cmd)
+                If ViewState("Added") <> "Y" Then Exit Sub
 
             End If
             Dim flag As Boolean
