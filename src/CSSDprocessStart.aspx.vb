@@ -134,7 +134,7 @@ Partial Class CSSD_CSSDprocessStart
             ViewState("statusBaseControl") = ""
             DataEntryVisible()
             Dim docBll As New CssdBLL
-            Dim b_IsRepeaterFilled = FillRepeater()
+            FillRepeater()
             ' The number shown is a proposal of five digits; cmdSave_Click saves it through Val.
             txtDocNo.Value = docBll.NextDocNo(5)
             If Request.QueryString("MachineCode") Is Nothing Then
