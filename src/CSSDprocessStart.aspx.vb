@@ -325,9 +325,9 @@ Partial Class CSSD_CSSDprocessStart
                     With rptItemSelection
                         For i As Integer = 0 To rptItemSelection.Items.Count - 1    'Delete Row on respective command args
                             ' A row whose SAVED value is empty came from a stored document (see
-                            ' the empty SAVED column at 1425), so its item and batch are kept for
-                            ' btndelete_Click and a confirmation is raised. Rows added in this
-                            ' session carry SAVED = 1 and are simply dropped.
+                            ' the empty SAVED column in ListGridViewforSearch), so its item and
+                            ' batch are kept for btndelete_Click and a confirmation is raised. Rows
+                            ' added in this session carry SAVED = 1 and are simply dropped.
                             If e.CommandArgument = CType(.Items(i).FindControl("hidSLno"), HtmlInputHidden).Value And CType(.Items(i).FindControl("hidSaved"), HtmlInputHidden).Value = "" Then
                                 tempitcode = CType(.Items(i).FindControl("hidItemCode"), HtmlInputHidden).Value
                                 tempbatchcode = CType(.Items(i).FindControl("hidBatchCode"), HtmlInputHidden).Value
